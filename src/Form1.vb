@@ -169,10 +169,10 @@ Public Class Form1
                 Label2.Visible = True
 
                 'Ping to google to check internet connections
-                If My.Computer.Network.Ping("www.google.com") Then
+                If My.Computer.Network.Ping(ConfigurationManager.AppSettings("PingHost")) Then
 
 
-                    Dim url As String = "https://downloads.example/erp/updates/updfiles64/erp_update.zip"
+                    Dim url As String = ConfigurationManager.AppSettings("UpdateUrl")
                     Dim outputLocation As String = Path.Combine(My.Application.Info.DirectoryPath, "DordaFen_ERP.zip")
 
                     ' Create directories if they do not exist
@@ -216,10 +216,10 @@ Public Class Form1
                     Label2.Visible = True
 
                     'Ping to google to check internet connections
-                    If My.Computer.Network.Ping("www.google.com") Then
+                    If My.Computer.Network.Ping(ConfigurationManager.AppSettings("PingHost")) Then
 
 
-                        Dim url As String = "https://downloads.example/erp/updates/updfiles64/erp_update.zip"
+                        Dim url As String = ConfigurationManager.AppSettings("UpdateUrl")
                         Dim outputLocation As String = Path.Combine(PathTxt.Text, "DordaFen_ERP.zip")
 
                         ' Create directories if they do not exist
