@@ -18,6 +18,7 @@ Public Class FormTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         form.Dispose()
+        Pump(300)
         File.Delete(updaterDll)
     End Sub
 

@@ -32,8 +32,14 @@ Public Class ProgramTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        If program IsNot Nothing AndAlso Not program.HasExited Then program.Kill()
+        If program IsNot Nothing AndAlso Not program.HasExited Then
+            program.Kill()
+            program.WaitForExit()
+        End If
         listener.Close()
+        For Each folder In {updater, dordaFen, desktop}
+            Directory.Delete(folder, True)
+        Next
     End Sub
 
     Private Sub Serve()
