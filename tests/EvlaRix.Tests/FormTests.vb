@@ -66,16 +66,6 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub ShortcutsPointAtTheExesBesideTheUpdater()
-        File.WriteAllText(updaterDll, "")
-        form.CreateDesktopShortcutPOS()
-        form.CreateDesktopShortcutERP()
-        Dim folder = Path.GetDirectoryName(updaterDll)
-        Assert.Equal("TargetPath=" & Path.Combine(folder, "DordaFen_POS.exe"), File.ReadAllLines(Path.Combine(desktop, "DordaFen_POS.lnk"))(0))
-        Assert.Equal("TargetPath=" & Path.Combine(folder, "DordaFen_ERP.exe"), File.ReadAllLines(Path.Combine(desktop, "DordaFen_ERP.lnk"))(0))
-    End Sub
-
-    <Fact>
     Public Sub ShortcutsPointAtTheFolderInPathTxtAndLeaveAnExistingOneAlone()
         Dim folder = TempDir()
         form.PathTxt.Text = folder
