@@ -130,6 +130,18 @@ Public Class Form1
         Next
     End Sub
 
+    Private Sub ExtractReplacing(zipPath As String, extractPath As String) 'ZipFile.ExtractToDirectory that replaces files already there
+        Dim folder As String = Path.GetFullPath(extractPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
+            For Each entry As ZipArchiveEntry In archive.Entries
+                Dim target As String = Path.GetFullPath(Path.Combine(folder, entry.FullName))
+                If Not target.StartsWith(folder) Then Throw New IOException("Zip entry outside the folder: " & entry.FullName)
+                Directory.CreateDirectory(Path.GetDirectoryName(target))
+                If entry.Name <> "" Then entry.ExtractToFile(target, True)
+            Next
+        End Using
+    End Sub
+
     Dim drag As Boolean
     Dim mousex As Integer
     Dim mousey As Integer
@@ -291,7 +303,7 @@ Public Class Form1
             Dim extractPath As String = folderPath
 
             ' Call the sub to unzip the file
-            ZipFile.ExtractToDirectory(zipPath, extractPath)
+            ExtractReplacing(zipPath, extractPath)
 
             'Extract ZIP
 
@@ -330,7 +342,7 @@ Public Class Form1
             Dim extractPath As String = folderPath
 
             ' Call the sub to unzip the file
-            ZipFile.ExtractToDirectory(zipPath, extractPath)
+            ExtractReplacing(zipPath, extractPath)
 
             'Extract ZIP
 

@@ -67,8 +67,9 @@ Public Class ProgramTests
 
     Private Sub MakeDordaFen(folder As String, Optional appNameDll As Boolean = True)
         If appNameDll Then File.WriteAllText(Path.Combine(folder, "AppName.dll"), "")
-        File.WriteAllText(Path.Combine(folder, "DordaFen_ERP.exe"), "old")
-        File.WriteAllText(Path.Combine(folder, "DordaFen_POS.exe"), "old")
+        For Each name In {"DordaFen_ERP.exe", "DordaFen_POS.exe", "readme.txt"}
+            File.WriteAllText(Path.Combine(folder, name), "old")
+        Next
     End Sub
 
     Private Sub Start(pingHost As String)
