@@ -130,6 +130,13 @@ Public Class Form1
         Next
     End Sub
 
+    Private Sub StopUpdate() 'lets the user try the update again or close
+        Timer2.Enabled = False
+        Label2.Visible = False
+        Button1.Enabled = True
+        Button2.Enabled = True
+    End Sub
+
     Private Sub ExtractReplacing(zipPath As String, extractPath As String) 'ZipFile.ExtractToDirectory that replaces files already there
         Dim folder As String = Path.GetFullPath(extractPath).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Using archive As ZipArchive = ZipFile.OpenRead(zipPath)
@@ -201,12 +208,14 @@ Public Class Form1
 
                 Else
 
+                    StopUpdate()
                     MsgBox("Computer not connected to the internet.")
 
                 End If
 
             Catch ex As Exception
                 ' Handle any exceptions that may occur
+                StopUpdate()
                 MsgBox("An error occurred: " & ex.Message)
             Finally
                 ' Set the mouse cursor back to the default appearance
@@ -249,12 +258,14 @@ Public Class Form1
 
                     Else
 
+                        StopUpdate()
                         MsgBox("Computer not connected to the internet.")
 
                     End If
 
                 Catch ex As Exception
                     ' Handle any exceptions that may occur
+                    StopUpdate()
                     MsgBox("An error occurred: " & ex.Message)
                 Finally
                     ' Set the mouse cursor back to the default appearance
@@ -269,6 +280,13 @@ Public Class Form1
     End Sub
 
     Private Sub webclient_DownloadDataCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs) 'when completed
+
+        CType(sender, WebClient).Dispose()
+        If e.Error IsNot Nothing Then
+            StopUpdate()
+            MsgBox("An error occurred: " & e.Error.Message)
+            Return
+        End If
 
         Dim appPath As String = My.Application.Info.DirectoryPath 'Get the current directory where the application is running
         Dim configFilePath As String = Path.Combine(appPath, "AppName.dll")
@@ -290,7 +308,9 @@ Public Class Form1
                     Try
                         File.Delete(appPathDlt)
                     Catch ex As Exception
-                        Console.WriteLine("Error Updating " & fileName & ": " & ex.Message)
+                        StopUpdate()
+                        MessageBox.Show("Error Updating " & fileName & ": " & ex.Message)
+                        Return
                     End Try
                 End If
             Next
@@ -329,7 +349,9 @@ Public Class Form1
                     Try
                         File.Delete(appPathDlt)
                     Catch ex As Exception
-                        Console.WriteLine("Error Updating " & fileName & ": " & ex.Message)
+                        StopUpdate()
+                        MessageBox.Show("Error Updating " & fileName & ": " & ex.Message)
+                        Return
                     End Try
                 End If
             Next

@@ -13,6 +13,7 @@ Public Class ProgramTests
     ReadOnly desktop As String = TempDir()
     ReadOnly listener As New HttpListener()
     Dim requests As Integer
+    Dim failFirst As Boolean
     Dim program As Process
     Dim window As String
 
@@ -57,8 +58,11 @@ Public Class ProgramTests
         Try
             Do
                 Dim context = listener.GetContext()
-                Interlocked.Increment(requests)
-                context.Response.OutputStream.Write(zip, 0, zip.Length)
+                If Interlocked.Increment(requests) = 1 AndAlso failFirst Then
+                    context.Response.StatusCode = 500
+                Else
+                    context.Response.OutputStream.Write(zip, 0, zip.Length)
+                End If
                 context.Response.Close()
             Loop
         Catch ex As Exception When Not listener.IsListening
@@ -89,9 +93,9 @@ Public Class ProgramTests
         Xdo($"mousemove --window {window} {x * CInt(geometry(7)) \ 622} {y * CInt(geometry(9)) \ 291} sleep 0.3 click 1")
     End Sub
 
-    Private Sub AssertUpdated(folder As String)
+    Private Sub AssertUpdated(folder As String, Optional tries As Integer = 1)
         Assert.True(program.WaitForExit(10000))
-        Assert.Equal(1, requests)
+        Assert.Equal(tries, requests)
         For Each name In {"DordaFen_ERP.exe", "DordaFen_POS.exe", "readme.txt"}
             Assert.Equal("new " & name, File.ReadAllText(Path.Combine(folder, name)))
         Next
@@ -100,11 +104,11 @@ Public Class ProgramTests
         Next
     End Sub
 
-    Private Sub AssertNothingDone(folder As String)
+    Private Sub AssertNothingDone(folder As String, Optional tries As Integer = 0)
         Assert.False(program.HasExited)
-        Assert.Equal(0, requests)
+        Assert.Equal(tries, requests)
         Assert.Equal("old", File.ReadAllText(Path.Combine(folder, "DordaFen_ERP.exe")))
-        Assert.False(File.Exists(Path.Combine(folder, "DordaFen_ERP.zip")))
+        If tries = 0 Then Assert.False(File.Exists(Path.Combine(folder, "DordaFen_ERP.zip")))
     End Sub
 
     <Fact>
@@ -139,6 +143,19 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub UpdateAfterAFailedDownloadKeepsTheExesAndCanBeTriedAgain()
+        MakeDordaFen(updater)
+        failFirst = True
+        Start("localhost")
+        Click(531, 261)
+        Xdo(Dismiss)
+        AssertNothingDone(updater, tries:=1)
+        Click(531, 261)
+        Xdo(Dismiss)
+        AssertUpdated(updater, tries:=2)
+    End Sub
+
+    <Fact>
     Public Sub UpdateWithoutAppNameDllDownloadsNothing()
         MakeDordaFen(updater, appNameDll:=False)
         Start("localhost")
@@ -154,6 +171,8 @@ Public Class ProgramTests
         Click(531, 261)
         Xdo(Dismiss)
         AssertNothingDone(updater)
+        Click(567, 20)
+        Assert.True(program.WaitForExit(10000))
     End Sub
 
 End Class
