@@ -202,7 +202,7 @@ Public Class Form1
 
                     Dim webclientzip As New WebClient()
                     webclientzip.Headers(HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                    AddHandler webclientzip.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                    AddHandler webclientzip.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
 
                     webclientzip.DownloadFileAsync(New Uri(url), outputLocation)
 
@@ -252,7 +252,7 @@ Public Class Form1
 
                         Dim webclientzip2 As New WebClient()
                         webclientzip2.Headers(HttpRequestHeader.UserAgent) = "Mozilla/5.0 (Windows NT 10.0; Win64; x64) VB.NET-Updater"
-                        AddHandler webclientzip2.DownloadFileCompleted, AddressOf webclient_DownloadDataCompleted
+                        AddHandler webclientzip2.DownloadFileCompleted, AddressOf webclient_DownloadFileCompleted
 
                         webclientzip2.DownloadFileAsync(New Uri(url), outputLocation)
 
@@ -279,7 +279,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub webclient_DownloadDataCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs) 'when completed
+    Private Sub webclient_DownloadFileCompleted(sender As Object, e As System.ComponentModel.AsyncCompletedEventArgs) 'when completed
 
         CType(sender, WebClient).Dispose()
         If e.Error IsNot Nothing Then
