@@ -297,12 +297,12 @@ Public Class Form1
 
             '-------Dlt All Files
 
-            Dim databasesPath As String = My.Application.Info.DirectoryPath
+            Dim dordaFenPath As String = My.Application.Info.DirectoryPath
 
             Dim filesToDelete() As String = {"DordaFen_ERP.exe", "DordaFen_POS.exe"} ' Add other files if available
 
             For Each fileName As String In filesToDelete
-                Dim appPathDlt As String = Path.Combine(databasesPath, fileName)
+                Dim appPathDlt As String = Path.Combine(dordaFenPath, fileName)
                 ' Check if the file exists, and then delete it
                 If File.Exists(appPathDlt) Then
                     Try
@@ -338,12 +338,12 @@ Public Class Form1
             Timer2.Enabled = False
             '-------Dlt All Files
 
-            Dim databasesPath As String = PathTxt.Text
+            Dim dordaFenPath As String = PathTxt.Text
 
             Dim filesToDelete() As String = {"DordaFen_ERP.exe", "DordaFen_POS.exe"} ' Add other files if available
 
             For Each fileName As String In filesToDelete
-                Dim appPathDlt As String = Path.Combine(databasesPath, fileName)
+                Dim appPathDlt As String = Path.Combine(dordaFenPath, fileName)
                 ' Check if the file exists, and then delete it
                 If File.Exists(appPathDlt) Then
                     Try
