@@ -15,17 +15,17 @@ Public Class Form1
                 Dim shortcutName As String = "DordaFen_POS.lnk" ' Name of the shortcut file
                 Dim desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Dim shortcutPath As String = Path.Combine(desktopPath, shortcutName)
-                Dim appPath1 As String = Path.Combine(My.Application.Info.DirectoryPath, "DordaFen_POS.exe")
+                Dim exePath As String = Path.Combine(My.Application.Info.DirectoryPath, "DordaFen_POS.exe")
 
 
                 If Not File.Exists(shortcutPath) Then
                     Dim shell As New IWshRuntimeLibrary.WshShell()
                     Dim shortcut As IWshRuntimeLibrary.WshShortcut = CType(shell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.WshShortcut)
-                    shortcut.TargetPath = appPath1 ' Set the target of the shortcut to the executable
-                    shortcut.WorkingDirectory = Path.GetDirectoryName(appPath1) ' Set the working directory
+                    shortcut.TargetPath = exePath ' Set the target of the shortcut to the executable
+                    shortcut.WorkingDirectory = Path.GetDirectoryName(exePath) ' Set the working directory
                     shortcut.WindowStyle = 1 ' Set window style (1 = Normal, 3 = Maximized, 7 = Minimized)
                     shortcut.Description = "Shortcut to DordaFen POS" ' Set a description for the shortcut
-                    shortcut.IconLocation = appPath1 & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
+                    shortcut.IconLocation = exePath & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
                     shortcut.Save() ' Save the shortcut to the desktop
                 End If
             Catch ex As Exception
@@ -36,18 +36,18 @@ Public Class Form1
                 Dim shortcutName As String = "DordaFen_POS.lnk" ' Name of the shortcut file
                 Dim desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Dim shortcutPath As String = Path.Combine(desktopPath, shortcutName)
-                Dim appPath1 As String = Path.Combine(PathTxt.Text, "DordaFen_POS.exe")
+                Dim exePath As String = Path.Combine(PathTxt.Text, "DordaFen_POS.exe")
 
                 If Not File.Exists(shortcutPath) Then
                     Dim shell As New IWshRuntimeLibrary.WshShell()
 
                     Dim shortcut As IWshRuntimeLibrary.WshShortcut = CType(shell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.WshShortcut)
 
-                    shortcut.TargetPath = appPath1 ' Set the target of the shortcut to the executable
-                    shortcut.WorkingDirectory = Path.GetDirectoryName(appPath1) ' Set the working directory
+                    shortcut.TargetPath = exePath ' Set the target of the shortcut to the executable
+                    shortcut.WorkingDirectory = Path.GetDirectoryName(exePath) ' Set the working directory
                     shortcut.WindowStyle = 1 ' Set window style (1 = Normal, 3 = Maximized, 7 = Minimized)
                     shortcut.Description = "Shortcut to DordaFen POS" ' Set a description for the shortcut
-                    shortcut.IconLocation = appPath1 & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
+                    shortcut.IconLocation = exePath & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
                     shortcut.Save() ' Save the shortcut to the desktop
                 End If
             Catch ex As Exception
@@ -66,17 +66,17 @@ Public Class Form1
                 Dim shortcutName As String = "DordaFen_ERP.lnk" ' Name of the shortcut file
                 Dim desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Dim shortcutPath As String = Path.Combine(desktopPath, shortcutName)
-                Dim appPath1 As String = Path.Combine(My.Application.Info.DirectoryPath, "DordaFen_ERP.exe")
+                Dim exePath As String = Path.Combine(My.Application.Info.DirectoryPath, "DordaFen_ERP.exe")
 
                 If Not File.Exists(shortcutPath) Then
                     Dim shell As New IWshRuntimeLibrary.WshShell()
                     Dim shortcut As IWshRuntimeLibrary.WshShortcut = CType(shell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.WshShortcut)
 
-                    shortcut.TargetPath = appPath1 ' Set the target of the shortcut to the executable
-                    shortcut.WorkingDirectory = Path.GetDirectoryName(appPath1) ' Set the working directory
+                    shortcut.TargetPath = exePath ' Set the target of the shortcut to the executable
+                    shortcut.WorkingDirectory = Path.GetDirectoryName(exePath) ' Set the working directory
                     shortcut.WindowStyle = 1 ' Set window style (1 = Normal, 3 = Maximized, 7 = Minimized)
                     shortcut.Description = "Shortcut to DordaFen ERP" ' Set a description for the shortcut
-                    shortcut.IconLocation = appPath1 & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
+                    shortcut.IconLocation = exePath & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
                     shortcut.Save() ' Save the shortcut to the desktop
                 End If
             Catch ex As Exception
@@ -87,17 +87,17 @@ Public Class Form1
                 Dim shortcutName As String = "DordaFen_ERP.lnk" ' Name of the shortcut file
                 Dim desktopPath As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
                 Dim shortcutPath As String = Path.Combine(desktopPath, shortcutName)
-                Dim appPath1 As String = Path.Combine(PathTxt.Text, "DordaFen_ERP.exe")
+                Dim exePath As String = Path.Combine(PathTxt.Text, "DordaFen_ERP.exe")
 
                 If Not File.Exists(shortcutPath) Then
                     Dim shell As New IWshRuntimeLibrary.WshShell()
                     Dim shortcut As IWshRuntimeLibrary.WshShortcut = CType(shell.CreateShortcut(shortcutPath), IWshRuntimeLibrary.WshShortcut)
 
-                    shortcut.TargetPath = appPath1 ' Set the target of the shortcut to the executable
-                    shortcut.WorkingDirectory = Path.GetDirectoryName(appPath1) ' Set the working directory
+                    shortcut.TargetPath = exePath ' Set the target of the shortcut to the executable
+                    shortcut.WorkingDirectory = Path.GetDirectoryName(exePath) ' Set the working directory
                     shortcut.WindowStyle = 1 ' Set window style (1 = Normal, 3 = Maximized, 7 = Minimized)
                     shortcut.Description = "Shortcut to DordaFen ERP" ' Set a description for the shortcut
-                    shortcut.IconLocation = appPath1 & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
+                    shortcut.IconLocation = exePath & ",0" ' Set the icon location (Index 0 is the first icon in the icon file)
                     shortcut.Save() ' Save the shortcut to the desktop
                 End If
             Catch ex As Exception
